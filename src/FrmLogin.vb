@@ -194,7 +194,7 @@ Public Class FrmLogin
 
                 Dim objResourceNode As XmlNode
                 For Each objResourceNode In objTasksNode.SelectSingleNode("resources").SelectNodes("*")
-                    objTask.ResourceNames = objResourceNode.InnerText
+                    objTask.ResourceNames = objTask.ResourceNames + IIf(objTask.ResourceNames = "", "", ",") + objResourceNode.InnerText
                 Next
             Next
         Catch objEx As Exception
