@@ -32,7 +32,6 @@ Public Class MspXmlRequest
     If Not IsNothing(xmlRequestDocument) Then
       ' Convert the string into a byte array.
       Dim byteArray() As Byte = StrToByteArray(xmlRequestDocument, encoding)
-      Dim debugByteArray As String = encoding.GetString(byteArray)
       ' Set the Method property of the WebRequest.
       webRequest.Method = "POST"
       ' Set the ContentType property of the WebRequest.
