@@ -45,14 +45,14 @@ Public Class FrmLogin
         Try
             connStream = objMspXmlRequest.GetResponseStream(gstrServerUrl, strxmlRequest, "text/xml", New UTF8Encoding())
 
-            Dim requestDOM As System.Xml.XmlDocument
-            requestDOM = New XmlDocument()
-            requestDOM.XmlResolver = Nothing
-            requestDOM.Load(connStream)
+            Dim responseDOM As System.Xml.XmlDocument
+            responseDOM = New XmlDocument()
+            responseDOM.XmlResolver = Nothing
+            responseDOM.Load(connStream)
 
             Dim objResponeNode As XmlNode
             Dim strHandel As String
-            For Each objResponeNode In requestDOM.DocumentElement.SelectNodes("//response")
+            For Each objResponeNode In responseDOM.DocumentElement.SelectNodes("//response")
 
                 strHandel = objResponeNode.Attributes("handle").InnerText
 
@@ -64,7 +64,7 @@ Public Class FrmLogin
             Next
 
             Dim objSessionNode As XmlNode
-            For Each objSessionNode In requestDOM.DocumentElement.SelectNodes("//session_id")
+            For Each objSessionNode In responseDOM.DocumentElement.SelectNodes("//session_id")
                 strsessionHash = objSessionNode.InnerText
                 fnd_log(strsessionHash)
             Next
@@ -72,7 +72,7 @@ Public Class FrmLogin
 
             Dim objSubprojectsNode As XmlNode
             cmbProject.Items.Clear()
-            For Each objSubprojectsNode In requestDOM.DocumentElement.SelectNodes("//subproject")
+            For Each objSubprojectsNode In responseDOM.DocumentElement.SelectNodes("//subproject")
 
                 cmbProject.Items.Add(objSubprojectsNode.Attributes("id").InnerText + "-" + objSubprojectsNode.InnerText)
 
@@ -102,7 +102,7 @@ Public Class FrmLogin
 
         Dim strxmlRequest As String
         Dim connStream As Stream
-        Dim requestDOM As System.Xml.XmlDocument
+        Dim responseDOM As System.Xml.XmlDocument
 
         fnd_log("Overriding  local Task...")
         Dim objTempTask As task
@@ -125,13 +125,13 @@ Public Class FrmLogin
         Try
             connStream = objMspXmlRequest.GetResponseStream(gstrServerUrl, strxmlRequest, "text/xml", New UTF8Encoding())
 
-            requestDOM = New XmlDocument()
-            requestDOM.XmlResolver = Nothing
-            requestDOM.Load(connStream)
+            responseDOM = New XmlDocument()
+            responseDOM.XmlResolver = Nothing
+            responseDOM.Load(connStream)
 
             Dim objResponeNode As XmlNode
             Dim strHandel As String
-            For Each objResponeNode In requestDOM.DocumentElement.SelectNodes("//response")
+            For Each objResponeNode In responseDOM.DocumentElement.SelectNodes("//response")
 
                 strHandel = objResponeNode.Attributes("handle").InnerText
 
@@ -142,7 +142,7 @@ Public Class FrmLogin
             Next
 
             Dim objResourceNode As XmlNode
-            For Each objResourceNode In requestDOM.DocumentElement.SelectNodes("//resource")
+            For Each objResourceNode In responseDOM.DocumentElement.SelectNodes("//resource")
                 objResource = applicationObject.ActiveProject.Resources.Add(objResourceNode.SelectSingleNode("unixname").InnerText)
 
             Next
@@ -163,13 +163,13 @@ Public Class FrmLogin
         Try
             connStream = objMspXmlRequest.GetResponseStream(gstrServerUrl, strxmlRequest, "text/xml", New UTF8Encoding())
 
-            requestDOM = New XmlDocument()
-            requestDOM.XmlResolver = Nothing
-            requestDOM.Load(connStream)
+            responseDOM = New XmlDocument()
+            responseDOM.XmlResolver = Nothing
+            responseDOM.Load(connStream)
 
             Dim objResponeNode As XmlNode
             Dim strHandel As String
-            For Each objResponeNode In requestDOM.DocumentElement.SelectNodes("//response")
+            For Each objResponeNode In responseDOM.DocumentElement.SelectNodes("//response")
 
                 strHandel = objResponeNode.Attributes("handle").InnerText
 
@@ -180,7 +180,7 @@ Public Class FrmLogin
                 End If
             Next
             Dim objTasksNode As XmlNode
-            For Each objTasksNode In requestDOM.DocumentElement.SelectNodes("//task")
+            For Each objTasksNode In responseDOM.DocumentElement.SelectNodes("//task")
                 objTask = applicationObject.ActiveProject.Tasks.Add(objTasksNode.SelectSingleNode("name").InnerText)
                 objTask.Number1 = objTasksNode.Attributes("id").InnerText
                 objTask.Number2 = intTrackerId
@@ -207,7 +207,7 @@ Public Class FrmLogin
     Private Sub MspUpload(ByVal intTrackerId As Integer)
         Dim strxmlRequest As String
         Dim connStream As Stream
-        Dim requestDOM As System.Xml.XmlDocument
+        Dim responseDOM As System.Xml.XmlDocument
 
         Dim lngUploadTime As DateTime = DateTime.Now
 
@@ -254,13 +254,13 @@ Public Class FrmLogin
         Try
             connStream = objMspXmlRequest.GetResponseStream(gstrServerUrl, strxmlRequest, "text/xml", New UTF8Encoding())
 
-            requestDOM = New XmlDocument()
-            requestDOM.XmlResolver = Nothing
-            requestDOM.Load(connStream)
+            responseDOM = New XmlDocument()
+            responseDOM.XmlResolver = Nothing
+            responseDOM.Load(connStream)
             Dim objResponeNode As XmlNode
 
             Dim strHandel As String
-            For Each objResponeNode In requestDOM.DocumentElement.SelectNodes("//response")
+            For Each objResponeNode In responseDOM.DocumentElement.SelectNodes("//response")
 
                 strHandel = objResponeNode.Attributes("handle").InnerText
 
