@@ -209,7 +209,7 @@ Public Class FrmLogin
         Dim connStream As Stream
         Dim responseDOM As System.Xml.XmlDocument
 
-        Dim lngUploadTime As DateTime = DateTime.Now
+        Dim dtmUploadTime As DateTime = DateTime.Now
 
         fnd_log("Validating ...start")
         Dim objCurTask As Task
@@ -239,7 +239,7 @@ Public Class FrmLogin
                                 "<duration>" & objCurTask.Duration & "</duration>" & _
                                 "<percent_complete>" & objCurTask.PercentComplete & "</percent_complete>" & _
                                 "<priority>" & objCurTask.Priority & "</priority>" & _
-                                "<lastmodified>" & lngUploadTime & "</lastmodified>" & _
+                                "<lastmodified>" & dtmUploadTime & "</lastmodified>" & _
                                 "<resources>" & "<resourcename effort = ""100"" >" & objCurTask.ResourceNames & "</resourcename>" & _
                                 "</resources>" & _
                                 "<dependenton/>" & _
