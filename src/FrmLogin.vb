@@ -105,7 +105,7 @@ Public Class FrmLogin
         Dim responseDOM As System.Xml.XmlDocument
 
         fnd_log("Overriding  local Task...")
-        Dim objTempTask As task
+        Dim objTempTask As Task
         For Each objTempTask In applicationObject.ActiveProject.Tasks
             If objTempTask.Number1 <> 0 Or (objTempTask.Number1 = 0 And objTempTask.Text10 = "Uploaded") Then
                 objTempTask.Delete()
@@ -284,7 +284,7 @@ Public Class FrmLogin
         End Try
         fnd_log("Uploading ...Complete")
 
-        Dim objTempTask As task
+        Dim objTempTask As Task
         For Each objTempTask In applicationObject.ActiveProject.Tasks
             If objTempTask.Number1 = 0 Then
                 objTempTask.Text10 = "Uploaded"
